@@ -708,7 +708,7 @@ Public Class Main
             i = buffer.IndexOf("ModDate =")
             If i > -1 Then
                 j = buffer.IndexOf(";", i)
-                buffer = buffer.Substring(0, i + 9) & " " & Format(Month(Now), "00") & "-" & Format(Day(Now), "00") & "-" & Format(Year(Now), "0000") & buffer.Substring(j)
+                buffer = buffer.Substring(0, i + 9) & " " & Format(Month(Now), "00") & "-" & Format(DateAndTime.Day(Now), "00") & "-" & Format(Year(Now), "0000") & buffer.Substring(j)
             End If
             i = buffer.IndexOf("ModTime =")
             If i > -1 Then
