@@ -1305,7 +1305,7 @@ Public Class Main
                         tvCube_Config.Nodes(0).Nodes.Clear()
                         ' The project name is the file name without folder or extension. For
                         ' example, "...\Cell4.cs2" gives "Cell4".
-                        tvCube_Config.Nodes(0).Text = OpenFileDialog.FileName.Substring(OpenFileDialog.FileName.LastIndexOf("\") + 1, OpenFileDialog.FileName.LastIndexOf(".") - OpenFileDialog.FileName.LastIndexOf("\") - 1)
+                        tvCube_Config.Nodes(0).Text = Path.GetFileNameWithoutExtension(OpenFileDialog.FileName)
                         tvCube_Config.Nodes(0).Nodes.Add(cFamily, ModObj.PartNo & " - " & ModObj.ProdName)
 
                         'Load line and modules to bus node
@@ -1370,7 +1370,7 @@ Public Class Main
 
                         ' The project is renamed before regenerating, so the ProdName suffix
                         ' carries the saved name.
-                        tvCube_Config.Nodes(0).Text = SaveFileDialog.FileName.Substring(SaveFileDialog.FileName.LastIndexOf("\") + 1, SaveFileDialog.FileName.LastIndexOf(".") - SaveFileDialog.FileName.LastIndexOf("\") - 1)
+                        tvCube_Config.Nodes(0).Text = Path.GetFileNameWithoutExtension(SaveFileDialog.FileName)
                         Generate_EDS()
                         xTN = New IO_Module
                         xTN = HW_Database(tvCube_Config.Nodes(0).Nodes(0).Name & "_" & tvCube_Config.Nodes(0).Nodes(0).Text.Substring(0, tvCube_Config.Nodes(0).Nodes(0).Text.IndexOf(" - ")))
@@ -1412,7 +1412,7 @@ Public Class Main
                 If SaveFileDialog.ShowDialog() = DialogResult.OK Then
                     ' Regenerates after renaming so the saved EDS carries the new name and the
                     ' current date and time.
-                    tvCube_Config.Nodes(0).Text = SaveFileDialog.FileName.Substring(SaveFileDialog.FileName.LastIndexOf("\") + 1, SaveFileDialog.FileName.LastIndexOf(".") - SaveFileDialog.FileName.LastIndexOf("\") - 1)
+                    tvCube_Config.Nodes(0).Text = Path.GetFileNameWithoutExtension(SaveFileDialog.FileName)
                     Generate_EDS()
                     Dim writer As StreamWriter = New StreamWriter(SaveFileDialog.FileName())
                     writer.Write(rtfEDS.Text)
