@@ -473,7 +473,8 @@ Public Class Main
 
             Dim no As Integer = 0
             xmlfile = Dir(XML_Path & "\*.xml", FileAttribute.Normal)
-            Do Until xmlfile = "" Or xmlfile = "temp.xml"
+            Do Until xmlfile = ""
+                If xmlfile = "temp.xml" Then xmlfile = Dir() : Continue Do
 
                 no += 1
                 ' Reading the files fills 0-50% of the bar, bus nodes 50-75% and modules 75-100%.
@@ -1722,7 +1723,7 @@ Public Class Main
                 Select Case MsgBox("Are you sure you want to remove the modular EDS file?", MsgBoxStyle.OkCancel)
                     Case MsgBoxResult.Ok
                         Try
-                            fileEDS = XML_Path & "\" & tvHW_Catalog.SelectedNode.Name & "_" & tvHW_Catalog.SelectedNode.Text.Substring(0, tvHW_Catalog.SelectedNode.Text.IndexOf(" - ")) & ".xml"
+                            fileEDS = XML_Path & "\" & tvHW_Catalog.SelectedNode.Name & "_" & tvHW_Catalog.SelectedNode.Text.Substring(0, tvHW_Catalog.SelectedNode.Text.IndexOf(" ")) & ".xml"
                             File.Delete(fileEDS)
                         Catch ex As Exception
                             MsgBox("Error removing modular EDS file (" & fileEDS & "): " & ex.Message, MsgBoxStyle.Critical)
