@@ -54,7 +54,7 @@ Public Class JobTests
         Drop(Catalog("56601 DI16"), Slot(0, 0))
         Drop(Catalog("56601 DI16"), Slot(0, 1))
         Assert.Equal("56601 DI16 - DI16", Slot(0, 1).Text)
-        Assert.Equal("2|56601 DI16|DI16|2|0|4...5|", IoRow(2))
+        Assert.Equal("2|56601 DI16|DI16|2|0|4...5|", Cells(M.dgIO_Map.Rows(2)))
         Assert.Equal(2, M.dgPart_List.Rows(1).Cells(1).Value)
         Assert.Contains("""Slot 02: Filter""", M.rtfEDS.Text)
         Assert.Empty(Shown)

@@ -46,9 +46,9 @@ Public Class RuleTests
         Assert.Equal("Empty Slot", Slot(1, 0).Text)
         Assert.Equal("56690 C - Expansion", Slot(1, 3).Text)
         Assert.Equal({"0|56507|Bus Node|2|1|0...1|0...0", "1|56601 DI16|DI16|2|0|2...3|", "2|56658 DO08|DO08|0|3||1...3", "3|56690 C|Expansion|0|0||",
-                      "4|56601 DI16|DI16|2|0|4...5|", "0|56507 Diagnostics|Diagnostics|4|0|6...9|", "|Total Bytes||10|4||"}, Enumerable.Range(0, M.dgIO_Map.Rows.Count).Select(AddressOf IoRow))
+                      "4|56601 DI16|DI16|2|0|4...5|", "0|56507 Diagnostics|Diagnostics|4|0|6...9|", "|Total Bytes||10|4||"}, M.dgIO_Map.Rows.Cast(Of DataGridViewRow).Select(AddressOf Cells))
         Assert.Equal({"1|1|56507|Bus Node", "2|2|56601 DI16|DI16", "3|1|56658 DO08|DO08", "4|1|56690 C|Expansion"},
-                     M.dgPart_List.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))))
+                     M.dgPart_List.Rows.Cast(Of DataGridViewRow).Select(AddressOf Cells))
         Assert.Contains(vbTab & "Input1 = 0xA,0,0x0001,""Input"",06,""20 04 24 64 30 03"","""";", M.rtfEDS.Text)
         Assert.Contains(vbTab & "Output1 = 0x4,0,0x0001,""Output"",06,""20 04 24 65 30 03"","""";", M.rtfEDS.Text)
     End Sub

@@ -14,8 +14,6 @@ Public MustInherit Class UiTest
     Protected ReadOnly Shown As New List(Of String)
     'Paths the file and folder dialogs are given, in order; a dialog with none left is cancelled
     Protected ReadOnly Paths As New Queue(Of String)
-    'Button that answers a message box
-    Protected Reply As String = "OK"
     Protected M As Main
     Private ReadOnly Answerer As New Timer With {.Interval = 100}
 
@@ -73,8 +71,9 @@ Public MustInherit Class UiTest
         Drop(Catalog("56507"), M.tvCube_Config.Nodes(0))
     End Sub
 
-    Protected Function IoRow(ByVal row As Integer) As String
-        Return String.Join("|", M.dgIO_Map.Rows(row).Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))
+    ''' <summary>The cells of a row of the IO Data or Part List grid, joined with "|".</summary>
+    Protected Shared Function Cells(ByVal row As DataGridViewRow) As String
+        Return String.Join("|", row.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))
     End Function
 
     Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs)
@@ -85,7 +84,7 @@ Public MustInherit Class UiTest
         Dim name As ComboBox = f.Controls.OfType(Of ComboBox).FirstOrDefault(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown)
         If text IsNot Nothing Then
             Shown.Add(CStr(text.GetValue(f)))
-            Press(f, Reply)
+            Press(f, "OK")
         ElseIf (tree IsNot Nothing Or name IsNot Nothing) And Paths.Count = 0 Then
             Press(f, "Cancel")
         ElseIf tree IsNot Nothing Then
