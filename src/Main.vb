@@ -1723,7 +1723,7 @@ Public Class Main
                 Select Case MsgBox("Are you sure you want to remove the modular EDS file?", MsgBoxStyle.OkCancel)
                     Case MsgBoxResult.Ok
                         Try
-                            fileEDS = XML_Path & "\" & tvHW_Catalog.SelectedNode.Name & "_" & tvHW_Catalog.SelectedNode.Text.Substring(0, tvHW_Catalog.SelectedNode.Text.IndexOf(" ")) & ".xml"
+                            fileEDS = XML_Path & "\" & tvHW_Catalog.SelectedNode.Name & "_" & HW_Database(tvHW_Catalog.SelectedNode.Name & "_" & tvHW_Catalog.SelectedNode.Text.Substring(0, tvHW_Catalog.SelectedNode.Text.IndexOf(" - "))).ProdCode & ".xml"
                             File.Delete(fileEDS)
                         Catch ex As Exception
                             MsgBox("Error removing modular EDS file (" & fileEDS & "): " & ex.Message, MsgBoxStyle.Critical)

@@ -91,7 +91,7 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Public Sub CatalogCut_IsRefusedWhileInUseAndOnABusNodeRemovesItsFamily()
+    Public Sub CatalogCut_IsRefusedWhileInUseRemovesAnEntrysOwnFileAndOnABusNodeItsFamily()
         Configure()
         Drop(Catalog("56601 DI16"), Slot(0, 0))
         M.tvHW_Catalog.SelectedNode = Catalog("56601 DI16")
@@ -101,6 +101,13 @@ Public Class RuleTests
         Assert.Equal(Enumerable.Repeat("Cannot remove module that is used in the actual configuration!", 2), Shown)
         Assert.Equal(6, Directory.GetFiles(XmlDir).Length)
         M.NewProjectToolStripMenuItem.PerformClick()
+        M.tvHW_Catalog.SelectedNode = Catalog("56507 Diagnostics")
+        Invoke("tvHW_Catalog_PopupMenuCut", Nothing, EventArgs.Empty)
+        Assert.False(File.Exists(Path.Combine(XmlDir, "800_56599.xml")))
+        Assert.True(File.Exists(Path.Combine(XmlDir, "800_56507.xml")))
+        Assert.Equal("Are you sure you want to remove the modular EDS file?", Shown.Last())
+        Assert.Equal(4, M.tvHW_Catalog.Nodes(0).Nodes.Count)
+        M.tvHW_Catalog.SelectedNode = Catalog("56507")
         Invoke("tvHW_Catalog_PopupMenuCut", Nothing, EventArgs.Empty)
         Assert.Equal("Are you sure you want to remove all modular EDS files of this bus node?", Shown.Last())
         Assert.Empty(Directory.GetFiles(XmlDir))
