@@ -1496,10 +1496,11 @@ Public Class Main
     End Sub
 
     ''' <summary>
-    ''' End stops the process at once. Settings are already saved whenever a path changes.
+    ''' Application.Exit closes the window and ends the message loop. Settings are already saved
+    ''' whenever a path changes.
     ''' </summary>
     Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
-        End
+        Application.Exit()
     End Sub
 
     Private Sub InfoToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles InfoToolStripMenuItem.Click

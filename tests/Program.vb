@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Run as "mono EDSGenerator.Tests.exe exit" by the Exit test: starts the program as its own Sub
-''' Main does and clicks File > Exit once the main window is open. Only when Exit fails to end the
-''' process does the window get closed and a line printed.
+''' Main does, opens the File menu once the main window is open and clicks Exit, as a user does.
+''' The line after Sub Main is printed only when Exit lets Sub Main return.
 ''' </summary>
 Module Program
 
@@ -10,14 +10,14 @@ Module Program
         AddHandler clicker.Tick, Sub()
                                      For Each f As Global.EDS_Generator.Main In Application.OpenForms.OfType(Of Global.EDS_Generator.Main)().ToArray()
                                          clicker.Stop()
+                                         f.ToolStripMenuItem1.ShowDropDown()
                                          f.ExitToolStripMenuItem.PerformClick()
-                                         f.Close()
                                      Next
                                  End Sub
         clicker.Start()
         My.MyApplication.Main(args)
-        Console.WriteLine("File > Exit did not end the program")
-        Return 1
+        Console.WriteLine("Sub Main returned")
+        Return 0
     End Function
 
 End Module
