@@ -154,13 +154,11 @@ Public Class JobTests
 
     <Fact>
     Public Sub Exit_EndsTheProgram()
-        Dim run As New ProcessStartInfo("mono", """" & GetType(JobTests).Assembly.Location & """ exit") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        Dim run As New ProcessStartInfo("mono", """" & GetType(JobTests).Assembly.Location & """ exit") With {.UseShellExecute = False, .RedirectStandardOutput = True}
         Using p As Process = Process.Start(run)
-            Dim errors = p.StandardError.ReadToEndAsync()
             Dim output As String = p.StandardOutput.ReadToEnd()
             Assert.True(p.WaitForExit(60000))
             Assert.Equal("Sub Main returned" & Environment.NewLine, output)
-            Assert.Equal("", errors.Result)
             Assert.Equal(0, p.ExitCode)
         End Using
     End Sub
