@@ -205,7 +205,7 @@ Public Class Main
         Dim collect As New Collection
         Dim i, j, k, p, buffer As Integer
         Dim key, value, linecontent As String
-        Dim reader As StreamReader
+        Dim reader As StreamReader = Nothing
         Dim xmlfilename As String
 
         'Step 1: Load file and extract the key and values to a collection.
@@ -285,6 +285,8 @@ Public Class Main
             ' file is kept.
             MsgBox("Read error at line" & buffer & " at file " & EDS_File & "!" & vbNewLine & ex.Message & vbNewLine & "Import failed!!!", MsgBoxStyle.Critical)
             Exit Sub
+        Finally
+            If reader IsNot Nothing Then reader.Close()
         End Try
 
         'Step 2: Extract modular information on Device_Modular section
@@ -646,6 +648,7 @@ Public Class Main
             StatusStrip.Update()
 
         Catch ex As Exception
+            tvHW_Catalog.EndUpdate()
             MsgBox("Error: " & ex.Message, MsgBoxStyle.Critical)
             ProgressBar.Value = 0
             StatusLbl.Text = "Status:"
@@ -846,11 +849,11 @@ Public Class Main
             'Add IO_Info section
             dgIO_Map.Rows.Add("", "Total Bytes", "", StartByte, OutputByte, "", "")
             i = buffer.IndexOf("Input1 = ,")
-            buffer = buffer.Substring(0, i + 8) & " 0x" & Hex(StartByte) & buffer.Substring(i + 8 + 1)
+            If i > -1 Then buffer = buffer.Substring(0, i + 8) & " 0x" & Hex(StartByte) & buffer.Substring(i + 8 + 1)
             ' Same patch for outputs, using the 9-character "Output1 =". For example, 3 output
             ' bytes give "Output1 = 0x3,...".
             i = buffer.IndexOf("Output1 = ,")
-            buffer = buffer.Substring(0, i + 9) & " 0x" & Hex(OutputByte) & buffer.Substring(i + 9 + 1)
+            If i > -1 Then buffer = buffer.Substring(0, i + 9) & " 0x" & Hex(OutputByte) & buffer.Substring(i + 9 + 1)
 
             ' The enumerator part is appended only after the Input1/Output1 patch, so the patch
             ' searches [IO_Info] alone.
@@ -1252,6 +1255,7 @@ Public Class Main
 
     'Load project file
     Private Sub LoadProject()
+        Dim reader As StreamReader = Nothing
 
         Try
             'Load application data to variable 
@@ -1267,7 +1271,7 @@ Public Class Main
 
             If OpenFileDialog.ShowDialog() = DialogResult.OK Then
 
-                Dim reader As StreamReader = New StreamReader(OpenFileDialog.OpenFile())
+                reader = New StreamReader(OpenFileDialog.OpenFile())
 
                 If reader IsNot Nothing Then
                     Dim cFamily As String = ""
@@ -1288,10 +1292,10 @@ Public Class Main
                         Dim LineNo, ModuleNo As Integer
                         For LineNo = 0 To MaxLineNo - 1
                             For ModuleNo = 0 To MaxModuleNo - 1
-                                tPN(LineNo * MaxLineNo + ModuleNo) = Trim(reader.ReadLine)
-                                If tPN(LineNo * MaxLineNo + ModuleNo) <> "None" Then
-                                    If Not HW_Database.Contains(cFamily & "_" & tPN(LineNo * MaxLineNo + ModuleNo)) Then
-                                        MsgBox("Module PartNo not on database." & vbNewLine & """" & tPN(LineNo * MaxLineNo + ModuleNo) & """ unknown!", MsgBoxStyle.Critical)
+                                tPN(LineNo * MaxModuleNo + ModuleNo) = Trim(reader.ReadLine)
+                                If tPN(LineNo * MaxModuleNo + ModuleNo) <> "None" Then
+                                    If Not HW_Database.Contains(cFamily & "_" & tPN(LineNo * MaxModuleNo + ModuleNo)) Then
+                                        MsgBox("Module PartNo not on database." & vbNewLine & """" & tPN(LineNo * MaxModuleNo + ModuleNo) & """ unknown!", MsgBoxStyle.Critical)
                                         Exit Sub
                                     End If
                                 End If
@@ -1316,13 +1320,13 @@ Public Class Main
 
                             For ModuleNo = 0 To MaxModuleNo - 1
 
-                                If tPN(LineNo * MaxLineNo + ModuleNo) = "None" Then
+                                If tPN(LineNo * MaxModuleNo + ModuleNo) = "None" Then
                                     ' This text must match what SaveProject and the drop handler
                                     ' use for an empty slot.
                                     tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes.Add(cFamily, ("Empty Slot"))
                                 Else
                                     ModObj = New IO_Module
-                                    ModObj = HW_Database((cFamily & "_" & tPN(LineNo * MaxLineNo + ModuleNo)))
+                                    ModObj = HW_Database((cFamily & "_" & tPN(LineNo * MaxModuleNo + ModuleNo)))
                                     tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes.Add(cFamily, ModObj.PartNo & " - " & ModObj.ProdName)
                                 End If
 
@@ -1345,6 +1349,8 @@ Public Class Main
             ' Generate_EDS returns early on the empty tree that ClearProject leaves.
             ClearProject()
             Generate_EDS()
+        Finally
+            If reader IsNot Nothing Then reader.Close()
         End Try
 
     End Sub
@@ -1353,6 +1359,7 @@ Public Class Main
     Private Sub SaveProject()
         ' Only allowed after an EDS has been generated.
         If rtfEDS.Text.Length > 0 Then
+            Dim writer As StreamWriter = Nothing
             Try
                 'Load application data to variable 
                 Dim xTN As IO_Module, xTN_Slot As IO_Module
@@ -1366,7 +1373,7 @@ Public Class Main
                 SaveFileDialog.FileName = tvCube_Config.Nodes(0).Text
                 SaveFileDialog.Title = "Save CS2 project file."
                 If SaveFileDialog.ShowDialog() = DialogResult.OK Then
-                    Dim writer As StreamWriter = New StreamWriter(SaveFileDialog.FileName())
+                    writer = New StreamWriter(SaveFileDialog.FileName())
                     If writer IsNot Nothing Then
 
                         ' The project is renamed before regenerating, so the ProdName suffix
@@ -1394,6 +1401,8 @@ Public Class Main
                 End If
             Catch ex As Exception
                 MsgBox("Error saving project file: " & ex.Message, MsgBoxStyle.Critical)
+            Finally
+                If writer IsNot Nothing Then writer.Close()
             End Try
         End If
 
@@ -1510,7 +1519,7 @@ Public Class Main
     ''' <summary>
     ''' Dropping a catalog bus node on the root rebuilds the whole configuration with empty slots.
     ''' Dropping a module on a slot is accepted only when the module's catalog parent has the slot's
-    ''' family. Every drop regenerates the EDS.
+    ''' family. Every drop of a node on a node regenerates the EDS.
     ''' </summary>
     Private Sub tvCube_Config_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles tvCube_Config.DragDrop
         Dim p As System.Drawing.Point = tvCube_Config.PointToClient(New Point(e.X, e.Y))
@@ -1519,6 +1528,7 @@ Public Class Main
 
         NewTarget = tvCube_Config.GetNodeAt(p)
         NewSource = e.Data.GetData(GetType(TreeNode))
+        If NewTarget Is Nothing OrElse NewSource Is Nothing Then Exit Sub
 
         ' Levels: 0 is the project, 1 the bus node, 2 a line, 3 a slot.
         Select Case NewTarget.Level
@@ -1537,7 +1547,7 @@ Public Class Main
             Case 3
                 ' Catalog module nodes are children of a bus node whose Name is the family, and
                 ' every slot's Name is the family too.
-                If NewSource.Parent.Name = NewTarget.Name Then
+                If NewSource.Parent IsNot Nothing AndAlso NewSource.Parent.Name = NewTarget.Name Then
                     If NewSource.Level > 0 Then
                         If NewSource.Text.IndexOf(" C ") > -1 Then       'Delete an unused Expand Bus Node (C-Type LXM28)
                             Dim xParent As TreeNode

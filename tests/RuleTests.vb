@@ -91,6 +91,47 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub Catalog_OfAModuleWithoutItsBusNodeFailsAndTheNextBuildIsShown()
+        StartWithCatalog()
+        File.Delete(Path.Combine(XmlDir, "800_56507.xml"))
+        Paths.Enqueue(Path.Combine(Data, "other"))
+        M.ImportModularEDSToolStripMenuItem.PerformClick()
+        Assert.StartsWith("Error: ", Shown.Single())
+        Paths.Enqueue(Path.Combine(Data, "eds"))
+        M.ImportModularEDSToolStripMenuItem.PerformClick()
+        Dim node As TreeNode = Catalog("56601 DI16")
+        Assert.Same(node, M.tvHW_Catalog.GetNodeAt(2, node.Bounds.Y + 2))
+    End Sub
+
+    <Fact>
+    Public Sub Drop_OnEmptySpaceOrOfOtherDataOrOfABusNodeOnASlotChangesNothing()
+        StartWithCatalog()
+        Dim p As Point = M.tvCube_Config.PointToScreen(New Point(2, M.tvCube_Config.ClientSize.Height - 2))
+        Invoke("tvCube_Config_DragDrop", M.tvCube_Config, New DragEventArgs(New DataObject(Catalog("56507")), 0, p.X, p.Y, DragDropEffects.Copy, DragDropEffects.Copy))
+        Drop("56507 - Bus Node", M.tvCube_Config.Nodes(0))
+        Assert.Equal(0, M.tvCube_Config.Nodes(0).Nodes.Count)
+        Drop(Catalog("56507"), M.tvCube_Config.Nodes(0))
+        Drop(Catalog("56507"), Slot(0, 0))
+        Drop("56601 DI16 - DI16", Slot(0, 1))
+        Assert.Equal(Enumerable.Repeat("Empty Slot", 4), Slot(0, 0).Parent.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+    End Sub
+
+    <Fact>
+    Public Sub LoadProject_PutsEachPartInItsSlotWhenLinesAndSlotsDiffer()
+        StartWithCatalog()
+        M.MaxLineNo = 2
+        Drop(Catalog("56507"), M.tvCube_Config.Nodes(0))
+        Drop(Catalog("56601 DI16"), Slot(0, 3))
+        Paths.Enqueue("Two")
+        M.SaveProjectToolStripMenuItem.PerformClick()
+        M.NewProjectToolStripMenuItem.PerformClick()
+        Paths.Enqueue("Two.cs2")
+        M.LoadProjectToolStripMenuItem.PerformClick()
+        Assert.Equal("56601 DI16 - DI16", Slot(0, 3).Text)
+        Assert.Empty(Shown)
+    End Sub
+
+    <Fact>
     Public Sub CatalogCut_IsRefusedWhileInUseRemovesAnEntrysOwnFileAndOnABusNodeItsFamily()
         Configure()
         Drop(Catalog("56601 DI16"), Slot(0, 0))

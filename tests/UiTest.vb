@@ -58,8 +58,8 @@ Public MustInherit Class UiTest
         Return M.tvCube_Config.Nodes(0).Nodes(0).Nodes(line).Nodes(pos)
     End Function
 
-    ''' <summary>Drops a catalog node on a node of the configuration, as a drag with the mouse does.</summary>
-    Protected Sub Drop(ByVal source As TreeNode, ByVal target As TreeNode)
+    ''' <summary>Drops a catalog node, or other data, on a node of the configuration, as a drag with the mouse does.</summary>
+    Protected Sub Drop(ByVal source As Object, ByVal target As TreeNode)
         target.EnsureVisible()
         Dim p As Point = M.tvCube_Config.PointToScreen(New Point(target.Bounds.X + 2, target.Bounds.Y + target.Bounds.Height \ 2))
         Invoke("tvCube_Config_DragDrop", M.tvCube_Config, New DragEventArgs(New DataObject(source), 0, p.X, p.Y, DragDropEffects.Copy, DragDropEffects.Copy))
