@@ -203,10 +203,10 @@ Public Class Main
         Dim xmlsettings As New XmlWriterSettings
         Dim xWriter As XmlWriter
         Dim collect As New Collection
-        Dim i, j, k, p, buffer As Integer
+        Dim i, j, k, p, fileLine As Integer
         Dim key, value, linecontent As String
         Dim reader As StreamReader = Nothing
-        Dim xmlfilename As String
+        Dim section As String
 
         'Step 1: Load file and extract the key and values to a collection.
         Try
@@ -214,8 +214,8 @@ Public Class Main
             ' are joined with no separator until a ";" closes the entry, so one entry may span
             ' several lines. Entries are stored as Section_Key.
             linecontent = ""
-            xmlfilename = ""
-            buffer = 1
+            section = ""
+            fileLine = 1
             reader = New StreamReader(EDS_Path & "\" & EDS_File)
             value = reader.ReadLine
             Do
@@ -236,10 +236,10 @@ Public Class Main
                     If linecontent.Substring(0, 1) = "[" Then
                         p = linecontent.IndexOf("]")
                         If p > -1 Then
-                            xmlfilename = Trim(linecontent.Substring(1, p - 1))
+                            section = Trim(linecontent.Substring(1, p - 1))
                             linecontent = ""
                         Else
-                            MsgBox("""]"" expected at line" & buffer & " at file " & EDS_File & "!" & vbNewLine & "Import failed!!!", MsgBoxStyle.Critical)
+                            MsgBox("""]"" expected at line" & fileLine & " at file " & EDS_File & "!" & vbNewLine & "Import failed!!!", MsgBoxStyle.Critical)
                             Exit Sub
                         End If
                     Else
@@ -256,7 +256,7 @@ Public Class Main
                                     key = key.Substring(2, key.Length - 2)
                                 End If
                                 ' For example, ProdCode in [Device] becomes "Device_ProdCode".
-                                key = xmlfilename & "_" & key
+                                key = section & "_" & key
 
                                 ' The value runs from the first "=" to the first ";" of the joined
                                 ' text, trimmed.
@@ -267,7 +267,7 @@ Public Class Main
                                 collect.Add(value, key)
                                 linecontent = ""
                             Else
-                                MsgBox("""="" expected at line" & buffer & " at file " & EDS_File & "!" & vbNewLine & "Import failed!!!", MsgBoxStyle.Critical)
+                                MsgBox("""="" expected at line" & fileLine & " at file " & EDS_File & "!" & vbNewLine & "Import failed!!!", MsgBoxStyle.Critical)
                                 Exit Sub
                             End If
                         End If
@@ -276,14 +276,14 @@ Public Class Main
                 End If
 
                 value = reader.ReadLine
-                buffer += 1
+                fileLine += 1
             Loop Until value Is Nothing
 
             reader.Close()
         Catch ex As Exception
             ' Any failure in this step stops before any XML is written, so the existing module
             ' file is kept.
-            MsgBox("Read error at line" & buffer & " at file " & EDS_File & "!" & vbNewLine & ex.Message & vbNewLine & "Import failed!!!", MsgBoxStyle.Critical)
+            MsgBox("Read error at line" & fileLine & " at file " & EDS_File & "!" & vbNewLine & ex.Message & vbNewLine & "Import failed!!!", MsgBoxStyle.Critical)
             Exit Sub
         Finally
             If reader IsNot Nothing Then reader.Close()
@@ -666,10 +666,10 @@ Public Class Main
             Dim InputRange, OutputRange As String
             Dim StartByte, OutputByte As Integer
             Dim LineNo, ModuleNo, cMod, ModCnt As Integer
-            Dim cLen As String
-            Dim modList As New System.Collections.ArrayList
+            Dim cLine As String
+            Dim paramList As New System.Collections.ArrayList
             Dim BusNode As IO_Module, cModule As IO_Module, BusNode_Dia As IO_Module
-            Dim cBusNode As String
+            Dim cPartNo As String
 
             'Clear data conteiners
             dgIO_Map.Rows.Clear()
@@ -753,23 +753,23 @@ Public Class Main
                         ' substitution.
                         k += 1
 
-                        cBusNode = tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes(ModuleNo).Text.Substring(0, tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes(ModuleNo).Text.IndexOf(" -"))
+                        cPartNo = tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes(ModuleNo).Text.Substring(0, tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes(ModuleNo).Text.IndexOf(" -"))
                         ' These part numbers read fixed replacement XML files instead of their
                         ' own. The parameter call and the enumerator call must name the same file
                         ' so their numbers line up.
-                        If cBusNode = "56658 DO08" Then
+                        If cPartNo = "56658 DO08" Then
                             'Special treatment for the 3-bytes 56658 DO08 module (only 1 byte needed)
                             buffer &= Read_Module_XML_File(XML_Path & "\" & Family_56507 & "_55000.xml", k, LineNo, ModuleNo, False)
                             eMod &= Read_Module_XML_File(XML_Path & "\" & Family_56507 & "_55000.xml", k, LineNo, ModuleNo, True)
-                        ElseIf cBusNode = "56658 DO16" Then
+                        ElseIf cPartNo = "56658 DO16" Then
                             'Special treatment for the 3-bytes 56658 DO16 module (only 2 bytes needed)
                             buffer &= Read_Module_XML_File(XML_Path & "\" & Family_56507 & "_55001.xml", k, LineNo, ModuleNo, False)
                             eMod &= Read_Module_XML_File(XML_Path & "\" & Family_56507 & "_55001.xml", k, LineNo, ModuleNo, True)
-                        ElseIf cBusNode = "56658 DO24" Then
+                        ElseIf cPartNo = "56658 DO24" Then
                             'Special treatment for the 3-bytes 56658 DO24 module (only 3 bytes needed)
                             buffer &= Read_Module_XML_File(XML_Path & "\" & Family_56507 & "_55002.xml", k, LineNo, ModuleNo, False)
                             eMod &= Read_Module_XML_File(XML_Path & "\" & Family_56507 & "_55002.xml", k, LineNo, ModuleNo, True)
-                        ElseIf cBusNode = "56658 DO32" Then
+                        ElseIf cPartNo = "56658 DO32" Then
                             'Special treatment for the 3-bytes 56658 DO32 module (all 4 bytes needed)
                             buffer &= Read_Module_XML_File(XML_Path & "\" & Family_56507 & "_55003.xml", k, LineNo, ModuleNo, False)
                             eMod &= Read_Module_XML_File(XML_Path & "\" & Family_56507 & "_55003.xml", k, LineNo, ModuleNo, True)
@@ -868,7 +868,7 @@ Public Class Main
 
             'Verify used modules
             StatusLbl.Text = "Status: Processing data (2/3)..."
-            modList.Clear()
+            paramList.Clear()
             j = buffer.IndexOf("[EnumPar]")                      ' Find the last nunber passed on EDS file
             ' The +10 skips the 8 characters of "[Params]" and the CR/LF that follows it. Each
             ' entry line is then cut at the next CR/LF, so everything from here on depends on
@@ -876,24 +876,24 @@ Public Class Main
             k = buffer.IndexOf("[Params]") + 10
             Do While k < j
                 i = buffer.IndexOf(Chr(13) + Chr(10), k)
-                cLen = buffer.Substring(k, i - k)
-                If cLen.Contains("Param") And cLen.Contains(" = ") Then
+                cLine = buffer.Substring(k, i - k)
+                If cLine.Contains("Param") And cLine.Contains(" = ") Then
                     ' Val reads the digits after "Param". It skips blanks and stops at the "=".
                     ' Comment lines such as "$ Parameters from module" contain "Param" but not " =
-                    ' ", so the test above leaves them out of modList.
-                    ModuleNo = CInt(Val(cLen.Substring(cLen.IndexOf("Param") + 5, cLen.IndexOf(" =") - cLen.IndexOf("Param") + 5)))
-                    modList.Add(ModuleNo)
+                    ' ", so the test above leaves them out of paramList.
+                    ModuleNo = CInt(Val(cLine.Substring(cLine.IndexOf("Param") + 5, cLine.IndexOf(" =") - cLine.IndexOf("Param") + 5)))
+                    paramList.Add(ModuleNo)
                 End If
                 k = i + 2
             Loop
-            For i = 0 To modList.Count - 1
+            For i = 0 To paramList.Count - 1
                 ' Every entry between [Params] and [EnumPar] is renumbered 1, 2, 3, ... in the
                 ' order it appears. Replace works on the whole buffer, so the matching [EnumPar]
                 ' entries get the same new numbers. The trailing space keeps "Param1 " from
                 ' matching inside "Param12 ". For example, Param3007 becomes Param9 if it is the
                 ' ninth entry.
-                buffer = buffer.Replace("Param" & modList.Item(i) & " ", "Param" & i + 1 & " ")
-                ProgressBar.Value = CInt(i * 100 / modList.Count)
+                buffer = buffer.Replace("Param" & paramList.Item(i) & " ", "Param" & i + 1 & " ")
+                ProgressBar.Value = CInt(i * 100 / paramList.Count)
                 StatusStrip.Update()
             Next i
             buffer &= vbNewLine & "$ End of file"
@@ -927,7 +927,7 @@ Public Class Main
             Dim key, value As String
             Dim k As Integer, c As String, x, y As Integer
             Dim xmlfile As XmlReader
-            Dim Assembly_Data As XmlReader
+            Dim Section_Data As XmlReader
 
             xmlfile = XmlReader.Create(file)
             Using (xmlfile)
@@ -1033,24 +1033,24 @@ Public Class Main
                     xmlfile.ReadToFollowing("Params")
                     buffer = buffer & "[Params]" & vbNewLine
 
-                    Assembly_Data = xmlfile.ReadSubtree()
-                    Using (Assembly_Data)
-                        Assembly_Data.Read()
-                        Do While Assembly_Data.Read()
+                    Section_Data = xmlfile.ReadSubtree()
+                    Using (Section_Data)
+                        Section_Data.Read()
+                        Do While Section_Data.Read()
                             ' Reading stops at the first element whose name contains "Proxy". This
                             ' works because Read_EDS_File writes all Param entries before any
                             ' ProxyParam entry.
-                            If Assembly_Data.Name.IndexOf("Proxy") <> -1 Then Exit Do
-                            Select Case Assembly_Data.NodeType
+                            If Section_Data.Name.IndexOf("Proxy") <> -1 Then Exit Do
+                            Select Case Section_Data.NodeType
                                 Case XmlNodeType.Element
-                                    If Assembly_Data.Name.IndexOf("Param") > -1 Then
+                                    If Section_Data.Name.IndexOf("Param") > -1 Then
                                         ' Substring(5) strips "Param", so element Param12 is
                                         ' written as "Param12 = ".
-                                        buffer = buffer & Chr(9) & "Param" & Assembly_Data.Name.Substring(5) & " = "
+                                        buffer = buffer & Chr(9) & "Param" & Section_Data.Name.Substring(5) & " = "
                                     End If
 
                                 Case XmlNodeType.Text
-                                    buffer = buffer & Assembly_Data.Value & ";" & vbNewLine
+                                    buffer = buffer & Section_Data.Value & ";" & vbNewLine
 
                             End Select
                         Loop
@@ -1061,20 +1061,20 @@ Public Class Main
                     xmlfile.ReadToFollowing("EnumPar")
                     buffer = vbNewLine & "[EnumPar]" & vbNewLine
 
-                    Assembly_Data = xmlfile.ReadSubtree()
-                    Using (Assembly_Data)
-                        Assembly_Data.Read()
-                        Do While Assembly_Data.Read()
-                            If Assembly_Data.Name.IndexOf("Proxy") <> -1 Then Exit Do
-                            Select Case Assembly_Data.NodeType
+                    Section_Data = xmlfile.ReadSubtree()
+                    Using (Section_Data)
+                        Section_Data.Read()
+                        Do While Section_Data.Read()
+                            If Section_Data.Name.IndexOf("Proxy") <> -1 Then Exit Do
+                            Select Case Section_Data.NodeType
                                 Case XmlNodeType.Element
                                     ' Substring(4) strips "Enum", so element Enum3 becomes the
                                     ' enumerator entry "Param3 = ", keyed by the parameter it
                                     ' belongs to.
-                                    buffer = buffer & Chr(9) & "Param" & Assembly_Data.Name.Substring(4) & " = "
+                                    buffer = buffer & Chr(9) & "Param" & Section_Data.Name.Substring(4) & " = "
 
                                 Case XmlNodeType.Text
-                                    key = Assembly_Data.Value
+                                    key = Section_Data.Value
                                     ' Keeps only the text of each "value,text" pair and drops the
                                     ' numbers. For example, 0,"Off",1,"On" becomes "Off","On".
                                     ' Texts must not contain a comma, because the loop pairs
@@ -1362,7 +1362,7 @@ Public Class Main
             Dim writer As StreamWriter = Nothing
             Try
                 'Load application data to variable 
-                Dim xTN As IO_Module, xTN_Slot As IO_Module
+                Dim BusNode As IO_Module, cModule As IO_Module
 
                 'Save data to text file
                 SaveFileDialog.InitialDirectory = PRJ_Path
@@ -1380,17 +1380,17 @@ Public Class Main
                         ' carries the saved name.
                         tvCube_Config.Nodes(0).Text = Path.GetFileNameWithoutExtension(SaveFileDialog.FileName)
                         Generate_EDS()
-                        xTN = New IO_Module
-                        xTN = HW_Database(tvCube_Config.Nodes(0).Nodes(0).Name & "_" & tvCube_Config.Nodes(0).Nodes(0).Text.Substring(0, tvCube_Config.Nodes(0).Nodes(0).Text.IndexOf(" - ")))
+                        BusNode = New IO_Module
+                        BusNode = HW_Database(tvCube_Config.Nodes(0).Nodes(0).Name & "_" & tvCube_Config.Nodes(0).Nodes(0).Text.Substring(0, tvCube_Config.Nodes(0).Nodes(0).Text.IndexOf(" - ")))
                         ' Slot lines carry only the part number; LoadProject takes the family from
                         ' this first line.
-                        writer.WriteLine(xTN.Family & "_" & xTN.PartNo)
+                        writer.WriteLine(BusNode.Family & "_" & BusNode.PartNo)
                         For LineNo = 0 To MaxLineNo - 1
                             For ModuleNo As Integer = 0 To MaxModuleNo - 1
                                 If tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes(ModuleNo).Text <> "Empty Slot" Then
-                                    xTN_Slot = New IO_Module
-                                    xTN_Slot = HW_Database(tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes(ModuleNo).Name & "_" & tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes(ModuleNo).Text.Substring(0, tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes(ModuleNo).Text.IndexOf(" - ")))
-                                    writer.WriteLine(xTN_Slot.PartNo)
+                                    cModule = New IO_Module
+                                    cModule = HW_Database(tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes(ModuleNo).Name & "_" & tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes(ModuleNo).Text.Substring(0, tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes(ModuleNo).Text.IndexOf(" - ")))
+                                    writer.WriteLine(cModule.PartNo)
                                 Else
                                     writer.WriteLine("None")
                                 End If
@@ -1690,7 +1690,7 @@ Public Class Main
     ''' </summary>
     Private Sub tvHW_Catalog_PopupMenuCut(ByVal sender As Object, ByVal e As System.EventArgs)
 
-        Dim fileEDS As String = ""
+        Dim fileXML As String = ""
         Dim Block As Boolean = False
         Dim ModuleNo, LineNo As Integer
 
@@ -1706,13 +1706,13 @@ Public Class Main
                     Try
                         ' The pattern uses the node's Name, the family, so every file of that
                         ' family is deleted, the bus node's included.
-                        fileEDS = Dir(XML_Path & "\" & tvHW_Catalog.SelectedNode.Name & "_*.xml", FileAttribute.Normal)
-                        Do While fileEDS <> ""
-                            File.Delete(XML_Path & "\" & fileEDS)
-                            fileEDS = Dir()
+                        fileXML = Dir(XML_Path & "\" & tvHW_Catalog.SelectedNode.Name & "_*.xml", FileAttribute.Normal)
+                        Do While fileXML <> ""
+                            File.Delete(XML_Path & "\" & fileXML)
+                            fileXML = Dir()
                         Loop
                     Catch ex As Exception
-                        MsgBox("Error removing modular EDS file (" & fileEDS & "): " & ex.Message, MsgBoxStyle.Critical)
+                        MsgBox("Error removing modular EDS file (" & fileXML & "): " & ex.Message, MsgBoxStyle.Critical)
                     End Try
                 Case Else
                     Exit Sub
@@ -1734,10 +1734,10 @@ Public Class Main
                 Select Case MsgBox("Are you sure you want to remove the modular EDS file?", MsgBoxStyle.OkCancel)
                     Case MsgBoxResult.Ok
                         Try
-                            fileEDS = XML_Path & "\" & tvHW_Catalog.SelectedNode.Name & "_" & HW_Database(tvHW_Catalog.SelectedNode.Name & "_" & tvHW_Catalog.SelectedNode.Text.Substring(0, tvHW_Catalog.SelectedNode.Text.IndexOf(" - "))).ProdCode & ".xml"
-                            File.Delete(fileEDS)
+                            fileXML = XML_Path & "\" & tvHW_Catalog.SelectedNode.Name & "_" & HW_Database(tvHW_Catalog.SelectedNode.Name & "_" & tvHW_Catalog.SelectedNode.Text.Substring(0, tvHW_Catalog.SelectedNode.Text.IndexOf(" - "))).ProdCode & ".xml"
+                            File.Delete(fileXML)
                         Catch ex As Exception
-                            MsgBox("Error removing modular EDS file (" & fileEDS & "): " & ex.Message, MsgBoxStyle.Critical)
+                            MsgBox("Error removing modular EDS file (" & fileXML & "): " & ex.Message, MsgBoxStyle.Critical)
                         End Try
                     Case Else
                         Exit Sub
