@@ -292,7 +292,6 @@ Public Class Main
         'Step 2: Extract modular information on Device_Modular section
         Dim cFamily As String = ""
         Dim xmlfilename_Module As String = ""
-        Dim cPartNo As String = ""
         Dim k1 As Integer
 
         ' The family is the second comma-separated field of Rack1. For example, "A,B,C" gives "B".
@@ -322,7 +321,7 @@ Public Class Main
         If cFamily.Length > 0 Then
             Try
                 xmlsettings.Indent = True
-                xmlsettings.IndentChars = ("    ")
+                xmlsettings.IndentChars = "    "
                 ' The file is written under a fixed temporary name and renamed at the end. A
                 ' missing required key exits before the rename, leaving the old module file in
                 ' place.
@@ -678,7 +677,6 @@ Public Class Main
             'Generate static part of the EDS
             If tvCube_Config.Nodes(0).Nodes.Count = 0 Then Exit Sub
 
-            BusNode = New IO_Module
             ' The bus node is found by family plus the text before " -", so a part number must not
             ' contain " -".
             BusNode = HW_Database(tvCube_Config.Nodes(0).Nodes(0).Name & "_" & tvCube_Config.Nodes(0).Nodes(0).Text.Substring(0, tvCube_Config.Nodes(0).Nodes(0).Text.IndexOf(" -")))
@@ -779,7 +777,6 @@ Public Class Main
                             eMod &= Read_Module_XML_File(XML_Path & "\" & tvCube_Config.Nodes(0).Nodes(0).Name & "_" & tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes(ModuleNo).Text.Substring(0, tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes(ModuleNo).Text.IndexOf(" ")) & ".xml", k, LineNo, ModuleNo, True)
                         End If
 
-                        cModule = New IO_Module
                         cModule = HW_Database(tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes(ModuleNo).Name & "_" & tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes(ModuleNo).Text.Substring(0, tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes(ModuleNo).Text.IndexOf(" -")))
 
                         If cModule.InputLength > 0 Then
@@ -823,7 +820,6 @@ Public Class Main
 
             'Agregar exepcion para LXM28 Diagnostics modules
             If tvCube_Config.Nodes(0).Nodes(0).Name = Family_56507 Then
-                BusNode_Dia = New IO_Module
                 ' The key Family_56507 & "_56507 Diagnostics" must exist in HW_Database; otherwise
                 ' the indexer throws and the catch abandons the whole generation. Its bytes are
                 ' appended after all modules, and it is not added to the part list.
@@ -1303,7 +1299,7 @@ Public Class Main
                         Next
 
                         'Load bus node data to tree nodes
-                        Dim ModObj As New IO_Module
+                        Dim ModObj As IO_Module
 
                         ModObj = HW_Database(cFamily & "_" & cBusNode)
 
@@ -1323,10 +1319,9 @@ Public Class Main
                                 If tPN(LineNo * MaxModuleNo + ModuleNo) = "None" Then
                                     ' This text must match what SaveProject and the drop handler
                                     ' use for an empty slot.
-                                    tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes.Add(cFamily, ("Empty Slot"))
+                                    tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes.Add(cFamily, "Empty Slot")
                                 Else
-                                    ModObj = New IO_Module
-                                    ModObj = HW_Database((cFamily & "_" & tPN(LineNo * MaxModuleNo + ModuleNo)))
+                                    ModObj = HW_Database(cFamily & "_" & tPN(LineNo * MaxModuleNo + ModuleNo))
                                     tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes.Add(cFamily, ModObj.PartNo & " - " & ModObj.ProdName)
                                 End If
 
@@ -1380,7 +1375,6 @@ Public Class Main
                         ' carries the saved name.
                         tvCube_Config.Nodes(0).Text = Path.GetFileNameWithoutExtension(SaveFileDialog.FileName)
                         Generate_EDS()
-                        BusNode = New IO_Module
                         BusNode = HW_Database(tvCube_Config.Nodes(0).Nodes(0).Name & "_" & tvCube_Config.Nodes(0).Nodes(0).Text.Substring(0, tvCube_Config.Nodes(0).Nodes(0).Text.IndexOf(" - ")))
                         ' Slot lines carry only the part number; LoadProject takes the family from
                         ' this first line.
@@ -1388,7 +1382,6 @@ Public Class Main
                         For LineNo = 0 To MaxLineNo - 1
                             For ModuleNo As Integer = 0 To MaxModuleNo - 1
                                 If tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes(ModuleNo).Text <> "Empty Slot" Then
-                                    cModule = New IO_Module
                                     cModule = HW_Database(tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes(ModuleNo).Name & "_" & tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes(ModuleNo).Text.Substring(0, tvCube_Config.Nodes(0).Nodes(0).Nodes(LineNo).Nodes(ModuleNo).Text.IndexOf(" - ")))
                                     writer.WriteLine(cModule.PartNo)
                                 Else
@@ -1604,7 +1597,7 @@ Public Class Main
         Dim myPoint As Point
         If e.Button = MouseButtons.Right Then
             myPoint = New Point(e.X, e.Y)
-            Dim ClickNode As New TreeNode
+            Dim ClickNode As TreeNode
             ClickNode = tvCube_Config.GetNodeAt(myPoint)
             If ClickNode IsNot Nothing Then
                 Select Case ClickNode.Level
@@ -1616,14 +1609,7 @@ Public Class Main
                     Case 3
 
                         Dim myMenu As ContextMenu
-                        Dim popPoint As Point
-                        popPoint = New Point
-                        popPoint = tvCube_Config.PointToScreen(myPoint)
-                        Dim formPoint As Point
-                        formPoint = New Point
-                        formPoint = Me.PointToClient(popPoint)
                         myMenu = New ContextMenu()
-                        myMenu.MenuItems.Clear()
                         myMenu.MenuItems.Add("Cut", New System.EventHandler(AddressOf tvCube_Config_PopupMenuCut))
                         myMenu.MenuItems.Add("Copy", New System.EventHandler(AddressOf tvCube_Config_PopupMenuCopy))
                         myMenu.MenuItems.Add("Paste", New System.EventHandler(AddressOf tvCube_Config_PopupMenuPaste))
@@ -1644,18 +1630,11 @@ Public Class Main
         Dim myPoint As Point
         If e.Button = MouseButtons.Right Then
             myPoint = New Point(e.X, e.Y)
-            Dim ClickNode As New TreeNode
+            Dim ClickNode As TreeNode
             ClickNode = tvHW_Catalog.GetNodeAt(myPoint)
             If ClickNode IsNot Nothing Then
                 Dim myMenu As ContextMenu
-                Dim popPoint As Point
-                popPoint = New Point
-                popPoint = tvHW_Catalog.PointToScreen(myPoint)
-                Dim formPoint As Point
-                formPoint = New Point
-                formPoint = Me.PointToClient(popPoint)
                 myMenu = New ContextMenu()
-                myMenu.MenuItems.Clear()
                 myMenu.MenuItems.Add("Cut", New System.EventHandler(AddressOf tvHW_Catalog_PopupMenuCut))
                 myMenu.MenuItems.Add("Copy", New System.EventHandler(AddressOf tvHW_Catalog_PopupMenuCopy))
                 myMenu.Show(tvHW_Catalog, myPoint)
